@@ -13,7 +13,7 @@ mysql < schema.sql
 dotnet build src/App.vbproj
 mkdir -p .run
 pkill -f fastcgi-mono-server4 || true
-[ -f .run/nginx.pid ] && nginx -p "$PWD/" -c nginx.conf -s stop && sleep 1 || true
+pkill -f "nginx -p .* -c nginx.conf" && sleep 1 || true
 MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 > .run/fastcgi.log 2>&1 &
 nginx -p "$PWD/" -c nginx.conf
 page=http://127.0.0.1:8080/summaryprefinishdocument.aspx
