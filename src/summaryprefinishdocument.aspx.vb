@@ -122,7 +122,7 @@ Partial Class Inventory_SummaryPrefinishDocument
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -154,7 +154,7 @@ Partial Class Inventory_SummaryPrefinishDocument
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 #End Region

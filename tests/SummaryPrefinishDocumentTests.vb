@@ -65,4 +65,10 @@ Public Class SummaryPrefinishDocumentTests
         Assert.Contains("id=""hdfDocumentID"" name=""hdfDocumentID"" value=""0""", page)
         Assert.Empty(ReportCells(page))
     End Sub
+
+    <Fact>
+    Public Sub NonNumericDocumentIDIsAnError()
+        Dim ex As WebException = Assert.Throws(Of WebException)(Function() GetPage("&DocumentID=abc&load=4&LangID=1"))
+        Assert.Equal(HttpStatusCode.InternalServerError, CType(ex.Response, HttpWebResponse).StatusCode)
+    End Sub
 End Class
