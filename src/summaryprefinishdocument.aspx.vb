@@ -132,7 +132,6 @@ Partial Class Inventory_SummaryPrefinishDocument
     Sub SetLanguage()
 
         Try
-            Dim langItem As Integer = 0
             Dim FormName As String = "Language02.xml"
             Dim path As String = Request.PhysicalApplicationPath
 
